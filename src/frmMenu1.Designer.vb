@@ -38,7 +38,7 @@ Partial Class frmMenu1
         '
         Me.lblMenu1.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold)
         Me.lblMenu1.Location = New System.Drawing.Point(1, 0)
-        Me.lblMenu1.Size = New System.Drawing.Size(56, 16)
+        Me.lblMenu1.Size = New System.Drawing.Size(56, 17)
         Me.lblMenu1.Text = "Menu 1"
         '
         'btnCompleteStruct

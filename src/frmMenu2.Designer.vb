@@ -62,7 +62,7 @@ Partial Public Class frmMenu2
         '
         Me.lblMenu2.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold)
         Me.lblMenu2.Location = New System.Drawing.Point(1, 0)
-        Me.lblMenu2.Size = New System.Drawing.Size(100, 16)
+        Me.lblMenu2.Size = New System.Drawing.Size(100, 17)
         Me.lblMenu2.Text = "Menu 2"
         '
         'btnTransferAsset

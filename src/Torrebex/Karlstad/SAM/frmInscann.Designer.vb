@@ -375,13 +375,13 @@ Partial Public Class frmInscann
         '
         Me.lblModeText.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold)
         Me.lblModeText.Location = New System.Drawing.Point(1, 236)
-        Me.lblModeText.Size = New System.Drawing.Size(159, 16)
+        Me.lblModeText.Size = New System.Drawing.Size(159, 17)
         '
         'lblActionText
         '
         Me.lblActionText.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular)
         Me.lblActionText.Location = New System.Drawing.Point(1, 253)
-        Me.lblActionText.Size = New System.Drawing.Size(167, 16)
+        Me.lblActionText.Size = New System.Drawing.Size(167, 17)
         '
         'btnStruct
         '
@@ -412,14 +412,14 @@ Partial Public Class frmInscann
         '
         Me.lblCabPosition.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold)
         Me.lblCabPosition.Location = New System.Drawing.Point(0, 62)
-        Me.lblCabPosition.Size = New System.Drawing.Size(72, 13)
+        Me.lblCabPosition.Size = New System.Drawing.Size(72, 17)
         Me.lblCabPosition.Text = "Cab Pos:"
         '
         'lblCabPosName
         '
         Me.lblCabPosName.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular)
         Me.lblCabPosName.Location = New System.Drawing.Point(64, 62)
-        Me.lblCabPosName.Size = New System.Drawing.Size(168, 14)
+        Me.lblCabPosName.Size = New System.Drawing.Size(168, 17)
         Me.lblCabPosName.Text = "[Current in DB]"
         '
         'lblNrTxt

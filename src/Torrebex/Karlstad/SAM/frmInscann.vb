@@ -596,12 +596,13 @@ Partial Public Class frmInscann
 
 #Region "Handle new row in grid"
     Private Sub handleNewRow() Handles udtLogicUnit.newRowEvent
-        ' Assumes Controls(1) of the grid is its vertical scroll bar. When it is visible it is
-        ' moved to Maximum so the newest row at the bottom stays in view after each new row or
-        ' font change.
-        If CType(CType(Me.grdMain.Controls(1), System.Windows.Forms.VScrollBar).Visible, Boolean) = True Then
-            CType(CType(Me.grdMain.Controls(1), System.Windows.Forms.VScrollBar), System.Windows.Forms.ScrollBar).Value = CType(CType(grdMain.Controls(1), System.Windows.Forms.VScrollBar), ScrollBar).Maximum
-        End If
+        ' The grid's vertical scroll bar, when there and visible, is moved to Maximum so the newest
+        ' row at the bottom stays in view after each new row or font change.
+        For Each vsbGrid As System.Windows.Forms.VScrollBar In Me.grdMain.Controls.OfType(Of System.Windows.Forms.VScrollBar)()
+            If CType(vsbGrid.Visible, Boolean) = True Then
+                CType(vsbGrid, System.Windows.Forms.ScrollBar).Value = CType(vsbGrid, ScrollBar).Maximum
+            End If
+        Next
         Me.setSiteId()
         Me.setCabPosGui()
         Me.setIdString()
