@@ -1472,7 +1472,8 @@ Public Class LogicUnit
     ''' <summary>
     ''' Returns True when the scanned ID is already a child or item of the current block, and the
     ''' caller then adds no row. A 2D scan also refreshes the product data of the matching row. An
-    ''' empty ID never matches.
+    ''' empty ID never matches. An ID found only in another structure's child rows raises
+    ''' alertYesNo and also returns True, so the row is added only by confirmInsert.
     ''' </summary>
     Private Function alreadyExists(ByVal intIndex As Integer) As Boolean
         ' Begin fix 20030321
@@ -1559,11 +1560,11 @@ Public Class LogicUnit
         Loop
 
         For j As Integer = 0 To dtTable.Rows.Count - 1
-            If getCellContent(i, 0) = Mode.structComplChild.ToString Then
+            If getCellContent(j, 0) = Mode.structComplChild.ToString Then
                 If isCalvalinID(getIDNumber()) Then
                     If getCellContent(j, 1) = getIDNumber() And j <> intRowIndex Then
                         If getFileString().StartsWith(TWO_DIM_PREFIX) Then
-                            updateRow(i)
+                            updateRow(j)
                         End If
                         If intRowIndex = -1 Then
                             RaiseEvent alertYesNo(TEXT.SAME_ID_INS_YES_NO)
@@ -1574,18 +1575,18 @@ Public Class LogicUnit
                 ElseIf isBamsID(getIDNumber()) Then
                     If getCellContent(j, 2) = getIDNumber() And j <> intRowIndex Then
                         If getFileString().StartsWith(TWO_DIM_PREFIX) Then
-                            updateRow(i)
+                            updateRow(j)
                         End If
                         If intRowIndex = -1 Then
                             RaiseEvent alertYesNo(TEXT.SAME_ID_INS_YES_NO)
                             Return True
                         End If
                     End If
-                ElseIf getCellContent(i, 0) = Mode.structAddChild.ToString Then
+                ElseIf getCellContent(j, 0) = Mode.structAddChild.ToString Then
                     If isCalvalinID(getIDNumber()) Then
                         If getCellContent(j, 1) = getIDNumber() And j <> intRowIndex Then
                             If getFileString().StartsWith(TWO_DIM_PREFIX) Then
-                                updateRow(i)
+                                updateRow(j)
                             End If
                             If intRowIndex = -1 Then
                                 RaiseEvent alertYesNo(TEXT.SAME_ID_INS_YES_NO)
@@ -1595,7 +1596,7 @@ Public Class LogicUnit
                     ElseIf isBamsID(getIDNumber()) Then
                         If getCellContent(j, 2) = getIDNumber() And j <> intRowIndex Then
                             If getFileString().StartsWith(TWO_DIM_PREFIX) Then
-                                updateRow(i)
+                                updateRow(j)
                             End If
                             If intRowIndex = -1 Then
                                 RaiseEvent alertYesNo(TEXT.SAME_ID_INS_YES_NO)
