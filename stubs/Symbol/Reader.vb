@@ -47,22 +47,7 @@ Namespace Symbol.Barcode
         Friend objPending As ReaderData
         Private objLastData As ReaderData
         Private objContext As SynchronizationContext
-        Private lstHandlers As New List(Of EventHandler)
-
-        ' A handler added again while it is attached is kept once, so each read reaches it once.
-        Public Custom Event ReadNotify As EventHandler
-            AddHandler(ByVal value As EventHandler)
-                If Not lstHandlers.Contains(value) Then lstHandlers.Add(value)
-            End AddHandler
-            RemoveHandler(ByVal value As EventHandler)
-                lstHandlers.Remove(value)
-            End RemoveHandler
-            RaiseEvent(ByVal sender As Object, ByVal e As EventArgs)
-                For Each objHandler As EventHandler In lstHandlers.ToArray()
-                    objHandler.Invoke(sender, e)
-                Next
-            End RaiseEvent
-        End Event
+        Public Event ReadNotify As EventHandler
 
         Public Sub New()
             Actions = New ReaderActions(Me)

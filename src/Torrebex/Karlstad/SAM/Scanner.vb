@@ -205,7 +205,8 @@ Namespace Torrebex.Karlstad.SAM
 		Private Function startScanner() As Boolean
 			If Not (symReader Is Nothing And symReaderData Is Nothing) Then
 				Try
-					'Install the data event handler.
+					'Install the data event handler, once: the handler of the last read is removed first.
+					RemoveHandler symReader.ReadNotify, readNotifyHandler
 					AddHandler symReader.ReadNotify, readNotifyHandler
 					symReader.Actions.Read(symReaderData)
 
