@@ -259,6 +259,7 @@ Public Class JobTests
         answerBox("Yes")
         frm = showMain()
         Assert.Equal("structAddParent", column(rows(frm), "Type"))
+        Assert.Equal(1, rows(frm).DataSet.Tables("PPCInfo").Rows.Count)
         answerBox("No")
         frm.mnuExit.PerformClick()
         Assert.Equal("Do you want to load old scanned data?", lstMessages(0))

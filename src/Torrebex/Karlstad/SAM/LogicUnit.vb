@@ -903,11 +903,15 @@ Public Class LogicUnit
     End Function
 
     ''' <summary>
-    ''' ReadXml merges into the existing tables. On failure the operator is asked yes/no.
+    ''' ReadXml merges into the existing tables; the backup's own status row is dropped, so PPCInfo
+    ''' keeps one row. On failure the operator is asked yes/no.
     ''' </summary>
     Public Sub readFromTmpFile(ByVal strTmpFileName As String)
         Try
             objDataSet.ReadXml(strTmpFileName)
+            Do While dtStatusTable.Rows.Count > 1
+                dtStatusTable.Rows.RemoveAt(1)
+            Loop
         Catch exc As Exception
             RaiseEvent alertYesNo(TEXT.COULD_NOT_READ_FILE)
         End Try
