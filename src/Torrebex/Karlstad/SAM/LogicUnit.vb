@@ -1241,16 +1241,16 @@ Public Class LogicUnit
                 End If
 
                 ' A position or site label only updates the location for later rows. The counter
-                ' raised above is taken back.
+                ' raised above is taken back before the label's own counter rule applies.
                 If isPosID(getIDNumber()) Then
-                    scannedPos()
                     intNumber -= 1
+                    scannedPos()
                     Exit Sub
                 End If
 
                 If isSiteID(getIDNumber()) Then
-                    scannedSiteID()
                     intNumber -= 1
+                    scannedSiteID()
                     Exit Sub
                 End If
 
@@ -1296,14 +1296,14 @@ Public Class LogicUnit
                 End If
 
                 If isPosID(getIDNumber()) Then
-                    scannedPos()
                     intNumber -= 1
+                    scannedPos()
                     Exit Sub
                 End If
 
                 If isSiteID(getIDNumber()) Then
-                    scannedSiteID()
                     intNumber -= 1
+                    scannedSiteID()
                     Exit Sub
                 End If
 
@@ -1348,14 +1348,14 @@ Public Class LogicUnit
                 End If
 
                 If isPosID(getIDNumber()) Then
-                    scannedPos()
                     intNumber -= 1
+                    scannedPos()
                     Exit Sub
                 End If
 
                 If isSiteID(getIDNumber()) Then
-                    scannedSiteID()
                     intNumber -= 1
+                    scannedSiteID()
                     Exit Sub
                 End If
 
