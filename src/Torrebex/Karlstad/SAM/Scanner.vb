@@ -187,12 +187,15 @@ Namespace Torrebex.Karlstad.SAM
 				readNotifyHandler = New EventHandler(AddressOf scannerReadNotify)
 			Catch ex As Symbol.Exceptions.InvalidRequestException
 				MessageBox.Show("InitScanner\r\nInvalid Operation\n" & ex.Message)
+				termScanner()
 				Return False
 			Catch ex As OperationFailureException
 				MessageBox.Show("InitScanner\r\nOperation Failure" & ex.Message)
+				termScanner()
 				Return False
 			Catch ex As UnimplementedFunctionException
 				MessageBox.Show("InitScanner\r\nUnimplemented Function" & ex.Message)
+				termScanner()
 				Return False
 			End Try
 			Return True
@@ -223,6 +226,9 @@ Namespace Torrebex.Karlstad.SAM
 					' This exception gives False without a message, unlike the others.
 					Return False
 				End Try
+			Else
+				' No reader: initScanner failed to create it.
+				Return False
 			End If
 			Return True
 		End Function
