@@ -509,6 +509,7 @@ Partial Public Class frmInscann
             Case LogicUnit.TEXT.UNABLE_TO_LOAD_SCANNER
                 MessageBox.Show(UNABLE_TO_LOAD_SCANNER, APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                 Me.Close()
+                Exit Sub
             Case LogicUnit.TEXT.NOT_CALVALIN_BAMS_ASSET
                 strAlertText = NOT_CALVALIN_BAMS_ASSET
             Case LogicUnit.TEXT.NOT_CALVALIN
