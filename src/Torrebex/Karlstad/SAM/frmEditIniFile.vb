@@ -131,8 +131,8 @@ Partial Public Class frmEditIniFile
                 txtGrid.Text = UCase(CStr(grdEditIniFile(intRowNum, intColNum)))
                 txtGrid.Visible = True
                 recCellBounds = grdEditIniFile.GetCellBounds(intRowNum, intColNum)
-                txtGrid.Left = recCellBounds.Left
-                txtGrid.Top = recCellBounds.Top
+                txtGrid.Left = grdEditIniFile.Left + recCellBounds.Left
+                txtGrid.Top = grdEditIniFile.Top + recCellBounds.Top
                 txtGrid.Width = recCellBounds.Width
                 ' Each row's format column caps how many characters can be typed.
                 txtGrid.MaxLength = objDataSet.Tables("level").Rows(intRowNum)("format")
