@@ -109,5 +109,6 @@ Public Class frmUpdate
             strComment = objComment.getComment
             strNote = NOTE
         End If
+        objComment.Dispose()
     End Sub
 End Class

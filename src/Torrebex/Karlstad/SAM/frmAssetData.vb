@@ -55,6 +55,8 @@ Partial Public Class frmAssetData
         strOldAsset = Nothing
         strManufSerialNo = Nothing
         strComment = Nothing
+        strOldComment = Nothing
+        strNote = Nothing
         strPosition = Nothing
 
         ' Position is offered only for child rows in add-child or complete-child mode.
@@ -534,6 +536,7 @@ Partial Public Class frmAssetData
             strComment = objCommentDialog.getComment
             strNote = NOTE
         End If
+        objCommentDialog.Dispose()
 
     End Sub
 
