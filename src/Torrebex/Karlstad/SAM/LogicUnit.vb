@@ -323,7 +323,7 @@ Public Class LogicUnit
     ''' start restore it.
     ''' </summary>
     Public Sub userID()
-        If udtScanner.getScanMode = 1 Then
+        If udtScanner.getScanMode = Scanner.ScanMode.enu2D Then
             udtScanner.changeScanMode()
             blnScanModeChanged = True
         End If
@@ -334,7 +334,7 @@ Public Class LogicUnit
     End Sub
 
     Public Sub currSiteID()
-        If udtScanner.getScanMode = 1 Then
+        If udtScanner.getScanMode = Scanner.ScanMode.enu2D Then
             udtScanner.changeScanMode()
             blnScanModeChanged = True
         End If
@@ -345,7 +345,7 @@ Public Class LogicUnit
     End Sub
 
     Public Sub cabPos()
-        If udtScanner.getScanMode = 1 Then
+        If udtScanner.getScanMode = Scanner.ScanMode.enu2D Then
             udtScanner.changeScanMode()
             blnScanModeChanged = True
         End If
@@ -788,7 +788,7 @@ Public Class LogicUnit
     End Function
 
     Public Function getScanModeText() As String
-        If udtScanner.getScanMode = 0 Then
+        If udtScanner.getScanMode = Scanner.ScanMode.enu1D2D Then
             Return ONE_TWO_DIM_TEXT
         Else
             Return TWO_DIM_TEXT
@@ -796,7 +796,7 @@ Public Class LogicUnit
     End Function
 
     Public Function getMenuModeText() As String
-        If udtScanner.getScanMode = 0 Then
+        If udtScanner.getScanMode = Scanner.ScanMode.enu1D2D Then
             Return MENU_TWO_DIM_TEXT
         Else
             Return MENU_ONE_TWO_DIM_TEXT
@@ -883,7 +883,7 @@ Public Class LogicUnit
         currentParent = String.Empty
         strTimeStamp = String.Empty
         intNumber = -1
-        intMode = 0 'Mode.Off
+        intMode = Mode.Off
         udtScanner.disable()
         RaiseEvent updated()
     End Sub
@@ -1030,7 +1030,7 @@ Public Class LogicUnit
             End If
             strModeText = String.Empty
             strActionText = String.Empty
-            intMode = 0 'Mode.Off
+            intMode = Mode.Off
             udtScanner.disable()
             deleteRow(dtTable.Rows.Count - 1)
             RaiseEvent updated()

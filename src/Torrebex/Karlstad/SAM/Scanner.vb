@@ -48,7 +48,7 @@ Namespace Torrebex.Karlstad.SAM
 		Public Sub New(ByVal objLogicUnit As LogicUnit, ByVal objTmpSetting As Setting)
 			objLogic = objLogicUnit
 			objSetting = objTmpSetting
-			intScanMode = 0
+			intScanMode = ScanMode.enu1D2D
 			symReader = Nothing
 			symReaderData = Nothing
 			readNotifyHandler = Nothing
@@ -116,16 +116,16 @@ Namespace Torrebex.Karlstad.SAM
 			If Not stopScanner() Then
 				Return False
 			Else
-				If intScanMode = 0 Then
+				If intScanMode = ScanMode.enu1D2D Then
 					symReader.Decoders.DisableAll()
 					symReader.Decoders.SetEnabled(DecoderTypes.PDF417, True)
-					intScanMode = 1
+					intScanMode = ScanMode.enu2D
 				Else
 					symReader.Decoders.DisableAll()
 					symReader.Decoders.SetEnabled(DecoderTypes.PDF417, True)
 					symReader.Decoders.SetEnabled(DecoderTypes.CODE39, True)
 					symReader.Decoders.SetEnabled(DecoderTypes.CODE128, True)
-					intScanMode = 0
+					intScanMode = ScanMode.enu1D2D
 				End If
 
 				If Not startScanner() Then
@@ -168,16 +168,16 @@ Namespace Torrebex.Karlstad.SAM
 						symReader.Decoders.SetEnabled(DecoderTypes.PDF417, True)
 						symReader.Decoders.SetEnabled(DecoderTypes.CODE39, True)
 						symReader.Decoders.SetEnabled(DecoderTypes.CODE128, True)
-						intScanMode = 0
+						intScanMode = ScanMode.enu1D2D
 					Else
 						symReader.Decoders.SetEnabled(DecoderTypes.PDF417, True)
-						intScanMode = 1
+						intScanMode = ScanMode.enu2D
 					End If
 				Else
 					symReader.Decoders.DisableAll()
 					symReader.Decoders.SetEnabled(DecoderTypes.CODE128, True)
 					symReader.Decoders.SetEnabled(DecoderTypes.CODE39, True)
-					intScanMode = 2
+					intScanMode = ScanMode.enu1D
 				End If
 
 				initReadParams()

@@ -863,11 +863,11 @@ Partial Public Class frmInscann
 #Region "Aktiv 2D scanner"
     Private Sub mnuUserId_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUserId.Click
         ' The stored mode is saved before the dialog and restored afterwards, so changing user,
-        ' site or cabinet position does not change the active scan mode. A stored mode of 0 also
+        ' site or cabinet position does not change the active scan mode. A stored mode of Off also
         ' stops the scanner again, because menuClick may have started it.
         Dim intCurrentMode As Integer = udtLogicUnit.getOldIntMode
         Me.menuClick(MENU_USERID)
-        If intCurrentMode = 0 Then
+        If intCurrentMode = LogicUnit.Mode.Off Then
             udtLogicUnit.stopScanner()
         End If
         udtLogicUnit.setOldIntMode(intCurrentMode)
@@ -876,7 +876,7 @@ Partial Public Class frmInscann
     Private Sub mnuSiteId_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSiteId.Click
         Dim intCurrentMode As Integer = udtLogicUnit.getOldIntMode
         Me.menuClick(MENU_CURR_SITEID)
-        If intCurrentMode = 0 Then
+        If intCurrentMode = LogicUnit.Mode.Off Then
             udtLogicUnit.stopScanner()
         End If
         udtLogicUnit.setOldIntMode(intCurrentMode)
@@ -885,7 +885,7 @@ Partial Public Class frmInscann
     Private Sub mnuCabPos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCabPos.Click
         Dim intCurrentMode As Integer = udtLogicUnit.getOldIntMode
         Me.menuClick(MENU_CAB_POS)
-        If intCurrentMode = 0 Then
+        If intCurrentMode = LogicUnit.Mode.Off Then
             udtLogicUnit.stopScanner()
         End If
         udtLogicUnit.setOldIntMode(intCurrentMode)
