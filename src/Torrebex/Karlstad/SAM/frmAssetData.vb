@@ -503,7 +503,7 @@ Partial Public Class frmAssetData
         End Try
     End Function
     Private Sub playSound(ByVal strFilepath As String)
-        frmInscann.WCE_PlaySound(strFilepath, Nothing, Fix(131073))
+        frmInscann.WCE_PlaySound(strFilepath, Nothing, frmInscann.Flags.SND_ASYNC Or frmInscann.Flags.SND_FILENAME)
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click

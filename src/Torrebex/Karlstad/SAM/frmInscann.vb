@@ -183,8 +183,8 @@ Partial Public Class frmInscann
 		strStoredMode = String.Empty
 		' These two instances are the only fonts given to the grid, because mnuChangeCharSize
 		' tests by reference.
-		fontGridNormal = New Font("Microsoft Sans Serif", 8.25, CType(FontStyle.Regular, FontStyle))
-		fontGridBig = New System.Drawing.Font("Microsoft Sans Serif", 10, CType(FontStyle.Regular, FontStyle))
+		fontGridNormal = New Font("Microsoft Sans Serif", 8.25, FontStyle.Regular)
+		fontGridBig = New System.Drawing.Font("Microsoft Sans Serif", 10, FontStyle.Regular)
         objSetting = New Setting
         udtLogicUnit = New LogicUnit(objSetting)
         dlgAssetData = New frmAssetData(objSetting, udtLogicUnit)
@@ -592,7 +592,7 @@ Partial Public Class frmInscann
     Private Sub playSound(ByVal strFilepath As String)
         ' SND_ASYNC returns at once so scanning is not held up by the sound, and SND_FILENAME
         ' makes the string a file path.
-        WCE_PlaySound(strFilepath, IntPtr.Zero, Fix(Flags.SND_ASYNC Or Flags.SND_FILENAME))
+        WCE_PlaySound(strFilepath, IntPtr.Zero, Flags.SND_ASYNC Or Flags.SND_FILENAME)
     End Sub
 
 #Region "Handle new row in grid"
@@ -600,8 +600,8 @@ Partial Public Class frmInscann
         ' The grid's vertical scroll bar, when there and visible, is moved to Maximum so the newest
         ' row at the bottom stays in view after each new row or font change.
         For Each vsbGrid As System.Windows.Forms.VScrollBar In Me.grdMain.Controls.OfType(Of System.Windows.Forms.VScrollBar)()
-            If CType(vsbGrid.Visible, Boolean) = True Then
-                CType(vsbGrid, System.Windows.Forms.ScrollBar).Value = CType(vsbGrid, ScrollBar).Maximum
+            If vsbGrid.Visible Then
+                vsbGrid.Value = vsbGrid.Maximum
             End If
         Next
         Me.setSiteId()
@@ -731,8 +731,8 @@ Partial Public Class frmInscann
                 ' The power API reports 255 when the battery percentage is unknown, which happens
                 ' for example on external power without a battery reading. It is shown as 100%
                 ' rather than 255%.
-                If strBatteries = CStr(255) Then
-                    strBatteries = CStr(100)
+                If strBatteries = "255" Then
+                    strBatteries = "100"
                 End If
 
                 mnuPowerStatus.Text = strBatteries & "%"
@@ -774,14 +774,13 @@ Partial Public Class frmInscann
         Me.frmCabPos.ShowDialog()
 
         If Me.frmCabPos.DialogResult = Windows.Forms.DialogResult.OK Then
-            ' The cabinet state is compared numerically with frmCabPos.state, using the same
-            ' mapping as buttonOkEventCabPos.
-            Dim strCabPosType As String = CType(Me.frmCabPos.getState, String)
+            ' The cabinet state is mapped as in buttonOkEventCabPos.
+            Dim enuCabPosType As frmCabPos.state = Me.frmCabPos.getState
             Dim strCabPos As String = Me.frmCabPos.getCabPos
 
-            If CType(strCabPosType, Double) = frmCabPos.state.value Then
+            If enuCabPosType = frmCabPos.state.value Then
                 lblCabPosName.Text = strCabPos
-            ElseIf CType(strCabPosType, Double) = frmCabPos.state.blank Then
+            ElseIf enuCabPosType = frmCabPos.state.blank Then
                 lblCabPosName.Text = BLANK
                 strCabPos = BLANK
             Else
