@@ -459,14 +459,9 @@ Public Class LogicUnit
         scannedData.strNote = struct.strNote
         scannedData.strPos = struct.strPos
         If scannedData.strPos = Nothing Then
-            Dim lngNums As Long
-            Dim strNumber As String = -1
-            lngNums = strNumber
-            setPos(lngNums)
+            setPos(-1)
         Else
-            Dim lngNums As Long
-            lngNums = scannedData.strPos
-            setPos(lngNums)
+            setPos(scannedData.strPos)
         End If
     End Sub
 
@@ -947,9 +942,6 @@ Public Class LogicUnit
         Dim strTime As String
         Dim objTime As Date = Now()
         If IsDate(objTime) Then
-            Dim strTmp As String
-
-            strTmp = CStr(objTime)
             strTime = Format(objTime, "yyyy-MM-dd_HHmmss")
             Me.strTimeStamp = String.Empty
             strFileNameMessage = String.Empty
@@ -2034,12 +2026,12 @@ Public Class LogicUnit
     ''' back in alreadyExists stops at it. The child position is also reset to 0.
     ''' </summary>
     Private Sub newEmptyRow()
-        Dim dtdtTableRow As DataRow = Nothing
+        Dim dtTableRow As DataRow = Nothing
 
         lngPos = 0
         setPos(lngPos)
-        dtdtTableRow = dtTable.NewRow
-        dtTable.Rows.Add(dtdtTableRow)
+        dtTableRow = dtTable.NewRow
+        dtTable.Rows.Add(dtTableRow)
         dtTable.AcceptChanges()
     End Sub
 
