@@ -68,7 +68,7 @@ Partial Public Class frmComment
         InputPanel1.Enabled = False
     End Sub
 
-    Private Sub frmComment_assetData(ByVal strValue As String) Handles udtLogUnit.comment
+    Private Sub udtLogUnit_comment(ByVal strValue As String) Handles udtLogUnit.comment
         ' Appends rather than replaces what is already typed.
         Me.txtComment.Text = Me.txtComment.Text & strValue
     End Sub

@@ -61,7 +61,7 @@ Partial Public Class frmCabPos
         Me.Close()
     End Sub
 
-    Private Sub InputForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmCabPos_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.txtInput.Focus()
     End Sub
 End Class
