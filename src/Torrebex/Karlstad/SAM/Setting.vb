@@ -18,9 +18,9 @@ Namespace Torrebex.Karlstad.SAM
         Private strUserID As String
         Private strAssetTriGram As String
         Private strEnableAssetControl As String
-        Private blnIsAssetControlEnable As String
+        Private blnIsAssetControlEnable As Boolean
         Private strEnabledAssetID As String
-        Private blnIsAssetIdEnable As String
+        Private blnIsAssetIdEnable As Boolean
         Private intAssetIDLength As Integer
         Private strEnable2DScanner As String
         Private strEnable2DButtonState As String
