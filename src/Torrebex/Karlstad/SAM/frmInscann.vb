@@ -627,13 +627,12 @@ Partial Public Class frmInscann
     ''' start.
     ''' </summary>
     Private Sub checkTmpFile()
-        Dim strTmpFile As String = TMP_FILE
-        If System.IO.File.Exists(strTmpFile) Then
+        If System.IO.File.Exists(TMP_FILE) Then
             Dim dlgResult As DialogResult = MessageBox.Show(LOAD_TEMP_FILE, APP_NAME, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
             If dlgResult = DialogResult.Yes Then
-                udtLogicUnit.readFromTmpFile(strTmpFile)
+                udtLogicUnit.readFromTmpFile(TMP_FILE)
             Else
-                System.IO.File.Delete(strTmpFile)
+                System.IO.File.Delete(TMP_FILE)
             End If
         End If
     End Sub
